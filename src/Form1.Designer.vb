@@ -42,6 +42,7 @@ Partial Class Form1
         Me.Label5 = New System.Windows.Forms.Label()
         Me.Label6 = New System.Windows.Forms.Label()
         Me.Connect_button = New System.Windows.Forms.Button()
+        Me.Turn_off_step_motor = New System.Windows.Forms.Button()
         CType(Me.TrackBar1, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.LED_rouge, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.LED_Verte, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -210,6 +211,16 @@ Partial Class Form1
         Me.Connect_button.Text = "Connect"
         Me.Connect_button.UseVisualStyleBackColor = False
         '
+        'Turn_off_step_motor
+        '
+        Me.Turn_off_step_motor.BackColor = System.Drawing.Color.DarkGray
+        Me.Turn_off_step_motor.Location = New System.Drawing.Point(270, 196)
+        Me.Turn_off_step_motor.Name = "Turn_off_step_motor"
+        Me.Turn_off_step_motor.Size = New System.Drawing.Size(88, 36)
+        Me.Turn_off_step_motor.TabIndex = 22
+        Me.Turn_off_step_motor.Text = "Turn off step motor"
+        Me.Turn_off_step_motor.UseVisualStyleBackColor = False
+        '
         'Form1
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
@@ -218,6 +229,7 @@ Partial Class Form1
         Me.BackgroundImage = Global.Webcam_step_motor.My.Resources.Resources.Webcam_background
         Me.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.ClientSize = New System.Drawing.Size(384, 356)
+        Me.Controls.Add(Me.Turn_off_step_motor)
         Me.Controls.Add(Me.Connect_button)
         Me.Controls.Add(Me.Label6)
         Me.Controls.Add(Me.Label5)
@@ -261,5 +273,6 @@ Partial Class Form1
     Friend WithEvents Label5 As System.Windows.Forms.Label
     Friend WithEvents Label6 As System.Windows.Forms.Label
     Friend WithEvents Connect_button As System.Windows.Forms.Button
+    Friend WithEvents Turn_off_step_motor As System.Windows.Forms.Button
 
 End Class

@@ -299,7 +299,7 @@ Public Class Form1
         If PIC_Command_Answer = 6 Then TrackBar1.Enabled = False
     End Sub
 
-    Private Sub Turn_off_step_motor_Click(sender As Object, e As EventArgs)
+    Private Sub Turn_off_step_motor_Click(sender As Object, e As EventArgs) Handles Turn_off_step_motor.Click
         'This tells the PIC to remove all driver activity (No more power consumtion to the motor) 0 will turn off what has been given like 1, 2 or 3
         Motor_Command = 6
         SEND_DATA_TO_PIC = {TX_DATA_RS232_BYTE_1, TX_DATA_RS232_BYTE_2, Motor_Command, TX_MOTOR_POSITION_BYTE_1, TX_MOTOR_POSITION_BYTE_2}

@@ -131,6 +131,19 @@ Public Class FormJobs
     End Sub
 
     <Fact>
+    Sub Turning_off_the_step_motor_sends_command_6_and_disables_the_slider()
+        Using form As Form1 = Connected()
+            Dim lineCount As Integer = ControllerLines().Length
+            form.Turn_off_step_motor.PerformClick()
+            WaitFor(Function() form.PIC_Answer_Box.Text = "Driver disabled", "Driver disabled")
+            Assert.Equal({"frame: 0 0 6 0 0 (command 6)"}, FramesSince(lineCount))
+            Assert.True(form.LED_rouge.Visible)
+            Assert.False(form.LED_Verte.Visible)
+            Assert.False(form.TrackBar1.Enabled)
+        End Using
+    End Sub
+
+    <Fact>
     Sub Choosing_a_port_in_the_box_reopens_it()
         Using form As Form1 = Connected()
             Dim index As Integer = form.COM_Select_Box.Items.IndexOf(Port)
