@@ -8,6 +8,7 @@
 ''' </summary>
 Module Program
     Sub Main(args As String())
+        ' Two streams: under Mono one FileStream that both reads and writes the pty echoes the frame it read.
         Dim input As New FileStream(args(0), FileMode.Open, FileAccess.Read, FileShare.ReadWrite, 1)
         Dim output As New FileStream(args(0), FileMode.Open, FileAccess.Write, FileShare.ReadWrite, 1)
         Dim position As Integer = 1
