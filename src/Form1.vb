@@ -26,11 +26,11 @@ Public Class Form1
 
     Private Sub Form1_FormClosing(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
 
-        ' The driver-disable frame goes out before the port closes.
+        ' The driver-disable frame goes out, when the port is open, before the port closes.
         Motor_Command = 6
 
         SEND_DATA_TO_PIC = {TX_DATA_RS232_BYTE_1, TX_DATA_RS232_BYTE_2, Motor_Command, TX_MOTOR_POSITION_BYTE_1, TX_MOTOR_POSITION_BYTE_2}
-        SerialPort.Write(SEND_DATA_TO_PIC, 0, SEND_DATA_TO_PIC.Length)
+        If SerialPort.IsOpen Then SerialPort.Write(SEND_DATA_TO_PIC, 0, SEND_DATA_TO_PIC.Length)
         SerialPort.Close()
 
         My.Settings.Com_Selected = Port_selected
@@ -104,7 +104,9 @@ Public Class Form1
         ' A move is sent only after "home set" (4) or "ready" (5). Setting 0 after the write
         ' blocks further moves until Timer1 sees answer 3.
         If PIC_Command_Answer = 5 Or PIC_Command_Answer = 4 Then
-            ' Releasing at the same position sends nothing.
+            ' The target is the slider's own value: a reply taken in during the drag overwrites
+            ' Motor_degree_now. Releasing at the same position sends nothing.
+            Motor_degree_now = TrackBar1.Value
             If Motor_degree_now = Previous_Motor_degree Then Exit Sub 'If the motor haven't already reach the degree then don't exit sub
             ' This must run before the bytes are built, because it sets Motor_degree and
             ' Motor_Command.
@@ -119,7 +121,7 @@ Public Class Form1
             TX_MOTOR_POSITION_BYTE_2 = Motor_position_array(1) 'High byte
 
             SEND_DATA_TO_PIC = {TX_DATA_RS232_BYTE_1, TX_DATA_RS232_BYTE_2, Motor_Command, TX_MOTOR_POSITION_BYTE_1, TX_MOTOR_POSITION_BYTE_2}
-            SerialPort.Write(SEND_DATA_TO_PIC, 0, SEND_DATA_TO_PIC.Length)
+            If SerialPort.IsOpen Then SerialPort.Write(SEND_DATA_TO_PIC, 0, SEND_DATA_TO_PIC.Length)
             PIC_Command_Answer = 0
         End If
     End Sub
@@ -167,7 +169,7 @@ Public Class Form1
         Motor_Command = 3 '0 to stop
         ' Only the command byte changes. The other four bytes repeat the last frame sent.
         SEND_DATA_TO_PIC = {TX_DATA_RS232_BYTE_1, TX_DATA_RS232_BYTE_2, Motor_Command, TX_MOTOR_POSITION_BYTE_1, TX_MOTOR_POSITION_BYTE_2}
-        SerialPort.Write(SEND_DATA_TO_PIC, 0, SEND_DATA_TO_PIC.Length)
+        If SerialPort.IsOpen Then SerialPort.Write(SEND_DATA_TO_PIC, 0, SEND_DATA_TO_PIC.Length)
     End Sub
     Sub Set_Motor_position() 'This command will set the PIC to think it is at home position where it says 1 degree
         Motor_Command = 4 '0 to stop
@@ -188,7 +190,7 @@ Public Class Form1
         TX_MOTOR_POSITION_BYTE_2 = Motor_position_array(1) 'High byte
 
         SEND_DATA_TO_PIC = {TX_DATA_RS232_BYTE_1, TX_DATA_RS232_BYTE_2, Motor_Command, TX_MOTOR_POSITION_BYTE_1, TX_MOTOR_POSITION_BYTE_2}
-        SerialPort.Write(SEND_DATA_TO_PIC, 0, SEND_DATA_TO_PIC.Length)
+        If SerialPort.IsOpen Then SerialPort.Write(SEND_DATA_TO_PIC, 0, SEND_DATA_TO_PIC.Length)
         ' Shows whatever answer was last received, because the reply to this command arrives
         ' later.
         Call indique_reponse_pic()
@@ -198,7 +200,7 @@ Public Class Form1
     Private Sub COM_Select_Box_SelectedIndexChanged(sender As Object, e As EventArgs) Handles COM_Select_Box.SelectedIndexChanged
         ' PortName cannot be changed while the port is open.
         SerialPort.Close()
-        ' Only indices 0 to 4 reopen a port. A later entry leaves the port closed.
+        ' Every listed entry reopens a port. No selection (-1) leaves the port closed.
         Select Case COM_Select_Box.SelectedIndex 'Depending on the COM name choosen a differente port name will be store into Port_selected
             Case 0
                 Port_selected = COM_Select_Box.SelectedItem
@@ -212,7 +214,7 @@ Public Class Form1
             Case 3
                 Port_selected = COM_Select_Box.SelectedItem
                 Call Open_com_port()
-            Case 4
+            Case Is >= 4
                 Port_selected = COM_Select_Box.SelectedItem
                 Call Open_com_port()
         End Select
@@ -263,10 +265,14 @@ Public Class Form1
         Dim Degree_Answer_from_pic(2) As Byte
 
         Try 'Try to read the 3 bytes into array Degree_position_data_from_pic
-            ' Read can return fewer than 3 bytes. Any byte not filled stays 0, and a failed read
+            ' Read can return fewer than 3 bytes, so it reads on until all 3 are in. A failed read
             ' leaves the fields as they were.
-            SerialPort.Read(Degree_Answer_from_pic, offset, bytes)
+            Dim received As Int32 = 0
+            Do While received < bytes
+                received += SerialPort.Read(Degree_Answer_from_pic, offset + received, bytes - received)
+            Loop
         Catch ex As Exception
+            Exit Sub
         End Try
         Try 'Try to convert the 2bytes into array Degree_position_data_from_pic
             ' The reply is 3 bytes: a little-endian UInt16 position, then an answer code. Example:
@@ -303,7 +309,7 @@ Public Class Form1
         'This tells the PIC to remove all driver activity (No more power consumtion to the motor) 0 will turn off what has been given like 1, 2 or 3
         Motor_Command = 6
         SEND_DATA_TO_PIC = {TX_DATA_RS232_BYTE_1, TX_DATA_RS232_BYTE_2, Motor_Command, TX_MOTOR_POSITION_BYTE_1, TX_MOTOR_POSITION_BYTE_2}
-        SerialPort.Write(SEND_DATA_TO_PIC, 0, SEND_DATA_TO_PIC.Length)
+        If SerialPort.IsOpen Then SerialPort.Write(SEND_DATA_TO_PIC, 0, SEND_DATA_TO_PIC.Length)
     End Sub
 
     Private Sub Connect_button_Click(sender As Object, e As EventArgs) Handles Connect_button.Click

@@ -13,6 +13,18 @@ Public Class FormJobs
         Return ControllerLines().Skip(lineCount).Where(Function(line) line.StartsWith("frame: ")).ToArray()
     End Function
 
+    ' Sends the bytes to the program as the controller does, from the far end of the serial line.
+    Private Shared Sub Reply(ParamArray bytes() As Byte)
+        Using far As New IO.FileStream(IO.Path.Combine(IO.Path.GetDirectoryName(Environment.GetEnvironmentVariable("PIC_LOG")), "pic"), IO.FileMode.Open, IO.FileAccess.Write, IO.FileShare.ReadWrite, 1)
+            far.Write(bytes, 0, bytes.Length)
+        End Using
+    End Sub
+
+    Private Shared Sub Pause(seconds As Double)
+        Dim until As Date = Date.Now.AddSeconds(seconds)
+        WaitFor(Function() Date.Now > until, seconds & " s")
+    End Sub
+
     Private Shared Function ControllerPosition() As Integer
         Dim answer As String = ControllerLines().Last(Function(line) line.StartsWith("answer: "))
         Return CInt(answer.Split("("c)(1).Replace("position ", "").TrimEnd(")"c))
@@ -90,6 +102,23 @@ Public Class FormJobs
             Assert.True(form.LED_Verte.Visible)
             Assert.False(form.LED_rouge.Visible)
             Assert.True(form.TrackBar1.Enabled)
+            ' A reply split across two receive events is taken whole: {44, 1, 3} is 300 with answer 3.
+            Reply(44)
+            Pause(0.5)
+            Reply(1, 3)
+            WaitFor(Function() form.PIC_Answer_Box.Text = "Last step received", "the split answer 3")
+            form.Connect_button.PerformClick()
+            WaitFor(Function() form.PIC_Answer_Box.Text = "Pic Ready", "Pic Ready")
+            Assert.Equal("300", form.Degree_TextBox.Text)
+            ' Connect with the port closed throws nothing in the timer.
+            Dim thrown As Exception = Nothing
+            Dim record As Threading.ThreadExceptionEventHandler = Sub(sender, e) thrown = e.Exception
+            AddHandler Application.ThreadException, record
+            form.SerialPort.Close()
+            form.Connect_button.PerformClick()
+            Pause(1)
+            RemoveHandler Application.ThreadException, record
+            Assert.Null(thrown)
         End Using
     End Sub
 
@@ -99,6 +128,15 @@ Public Class FormJobs
             Dim start As Integer = form.TrackBar1.Value
             MoveAndReconnect(form, start + 40, 1, 40)
             MoveAndReconnect(form, start + 10, 2, 30)
+            ' A reply taken in while the slider is held (here the home answer) leaves the target as dragged.
+            form.Home_Pos.PerformClick()
+            form.TrackBar1.Value = 50
+            Raise(form.TrackBar1, "OnScroll", EventArgs.Empty)
+            WaitFor(Function() form.PIC_Answer_Box.Text = "Home set", "Home set")
+            Dim lineCount As Integer = ControllerLines().Length
+            Raise(form.TrackBar1, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
+            WaitFor(Function() form.PIC_Answer_Box.Text = "Last step received", "the controller's answer 3")
+            Assert.Equal({"frame: 49 0 1 50 0 (command 1)"}, FramesSince(lineCount))
         End Using
     End Sub
 
@@ -107,8 +145,7 @@ Public Class FormJobs
         Using form As Form1 = Connected()
             Dim lineCount As Integer = ControllerLines().Length
             Drag(form, form.TrackBar1.Value)
-            Dim until As Date = Date.Now.AddSeconds(1)
-            WaitFor(Function() Date.Now > until, "a second")
+            Pause(1)
             Assert.Empty(FramesSince(lineCount))
             Assert.True(form.TrackBar1.Enabled)
         End Using
@@ -154,6 +191,12 @@ Public Class FormJobs
             Assert.True(form.SerialPort.IsOpen)
             Assert.Equal(Port, form.SerialPort.PortName)
             WaitFor(Function() FramesSince(lineCount).Length > 0, "the reopened port's command 3")
+            ' The sixth entry and later reopen too.
+            Do While form.COM_Select_Box.Items.Count < 6
+                form.COM_Select_Box.Items.Add(Port)
+            Loop
+            form.COM_Select_Box.SelectedIndex = 5
+            Assert.True(form.SerialPort.IsOpen)
         End Using
     End Sub
 
@@ -174,7 +217,14 @@ Public Class FormJobs
             form.Show()
             Assert.True(form.SerialPort.IsOpen)
             Assert.Equal(Port, form.SerialPort.PortName)
+            ' Closing with the port closed still saves the port.
+            form.SerialPort.Close()
+            Webcam_step_motor.My.MySettings.Default.Com_Selected = ""
+            Webcam_step_motor.My.MySettings.Default.Save()
+            form.Close()
         End Using
+        Webcam_step_motor.My.MySettings.Default.Reload()
+        Assert.Equal(Port, Webcam_step_motor.My.MySettings.Default.Com_Selected)
     End Sub
 
     <Fact>
