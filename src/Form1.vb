@@ -24,7 +24,7 @@ Public Class Form1
     Dim PIC_answer As String
 
 
-    Private Sub Form1_FormClosing(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
+    Private Sub Form1_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
 
         ' The driver-disable frame goes out, when the port is open, before the port closes.
         Motor_Command = 6
@@ -71,7 +71,7 @@ Public Class Form1
 
     End Sub
 
-    Private Sub Timer1_Tick_1(sender As Object, e As EventArgs) Handles Timer1.Tick
+    Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles Timer1.Tick
         'This timer will monitor if the answer back from PIC has been receive or not and will set the progress bar, trackbar and textbox to the good position
         If PIC_Command_Answer = 3 Then 'When 3 is receive this indicate that the PIC has move to exactly to the same degree as the track bar
             TrackBar1.Enabled = True
@@ -253,7 +253,7 @@ Public Class Form1
     ''' DataReceived is raised on a SerialPort worker thread, so this only stores into fields. The
     ''' timers copy those values onto the controls.
     ''' </summary>
-    Sub SerialPort1_DataReceived(ByVal sender As Object, ByVal e As System.IO.Ports.SerialDataReceivedEventArgs) Handles SerialPort.DataReceived
+    Sub SerialPort_DataReceived(ByVal sender As Object, ByVal e As System.IO.Ports.SerialDataReceivedEventArgs) Handles SerialPort.DataReceived
 
         'This whole sub is used to receive data from PIC and place the Degree angle received into the appropriate board for show
 
