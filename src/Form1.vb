@@ -264,7 +264,7 @@ Public Class Form1
 
         Dim Degree_Answer_from_pic(2) As Byte
 
-        Try 'Try to read the 3 bytes into array Degree_position_data_from_pic
+        Try 'Try to read the 3 bytes into array Degree_Answer_from_pic
             ' Read can return fewer than 3 bytes, so it reads on until all 3 are in. A failed read
             ' leaves the fields as they were.
             Dim received As Int32 = 0
@@ -274,7 +274,7 @@ Public Class Form1
         Catch ex As Exception
             Exit Sub
         End Try
-        Try 'Try to convert the 2bytes into array Degree_position_data_from_pic
+        Try 'Try to convert the 2bytes into array Degree_Answer_from_pic
             ' The reply is 3 bytes: a little-endian UInt16 position, then an answer code. Example:
             ' {44, 1, 3} gives 44 + 1*256 = 300, with answer 3.
             Motor_degree_now = BitConverter.ToUInt16(Degree_Answer_from_pic, 0)
